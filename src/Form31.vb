@@ -91,7 +91,7 @@ Public Class Form31
             Button1.Text = "次の問題"
             Button1.Hide()
 
-            Form43.Close()
+            Form33.Close()
 
             kotafugo = ""
             kotafugoa = 1

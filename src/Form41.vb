@@ -276,7 +276,7 @@ Public Class Form41
         Dim btm As New Bitmap(PictureBox1.Image)
         Dim g As Graphics
         g = Graphics.FromImage(canvasall)
-        If Form2.PictureBox1.Image IsNot Nothing Then
+        If Form42.PictureBox1.Image IsNot Nothing Then
             Dim btm2 As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(btm2, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
         End If
@@ -301,7 +301,7 @@ Public Class Form41
         Dim btm As New Bitmap(PictureBox1.Image)
         Dim g As Graphics
         g = Graphics.FromImage(canvasall)
-        If Form2.PictureBox1.Image IsNot Nothing Then
+        If Form42.PictureBox1.Image IsNot Nothing Then
             Dim btm2 As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(btm2, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
         End If
