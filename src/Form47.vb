@@ -1,0 +1,3 @@
+Public Class Form47
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Form49
+
+End Class

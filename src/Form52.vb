@@ -1,0 +1,3 @@
+Public Class Form52
+
+End Class
