@@ -12,11 +12,13 @@ Module Kaiho
     Function bunsu(fugofa As Integer, f1 As Integer, f2 As Integer, fugoba As Integer, b1 As Integer, b2 As Integer,
                    kotafu As Integer, kota1 As Integer, kota2 As Integer, Optional shosu As Boolean = False) As String
         Dim bunbo As Integer = f2 * b2
-        Dim shiki As String = If(fugofa < 0, "-", "") & f1 & "/" & f2 & If(fugoba < 0, " - ", " + ")
+        Dim fugof As String = If(fugofa < 0, "-", "")
+        Dim fugob As String = If(fugoba < 0, " - ", " + ")
+        Dim shiki As String = fugof & f1 & "/" & f2 & fugob
         Dim wa As String = "= " & (fugofa * f1 * b2 + fugoba * b1 * f2) & "/" & bunbo
         Dim kotae As String = "= " & If(kotafu < 0, "-", "") & kota1 & If(kota2 = 1, "", "/" & kota2)
         Return If(shosu, shiki & (b1 / b2).ToString & vbLf & "= ", "") & shiki & b1 & "/" & b2 & vbLf &
-            "= " & If(fugofa < 0, "-", "") & (f1 * b2) & "/" & bunbo & If(fugoba < 0, " - ", " + ") & (b1 * f2) & "/" & bunbo & vbLf &
+            "= " & fugof & (f1 * b2) & "/" & bunbo & fugob & (b1 * f2) & "/" & bunbo & vbLf &
             If(wa = kotae, kotae, wa & vbLf & kotae)
     End Function
 
@@ -32,13 +34,18 @@ Module Kaiho
             ookii = b
             chiisai = a
         End If
-        Return "= (" & fugou(a) & (Math.Abs(a) / waru).ToString & ") + (" & fugou(b) & (Math.Abs(b) / waru).ToString & ")" & vbLf &
-            "= " & fugou(ookii) & "(" & (Math.Abs(ookii) / waru).ToString & If((a < 0) = (b < 0), " + ", " - ") &
-            (Math.Abs(chiisai) / waru).ToString & ")" & vbLf &
+        Return "= (" & fugou(a) & ookisa(a, waru) & ") + (" & fugou(b) & ookisa(b, waru) & ")" & vbLf &
+            "= " & fugou(ookii) & "(" & ookisa(ookii, waru) & If((a < 0) = (b < 0), " + ", " - ") &
+            ookisa(chiisai, waru) & ")" & vbLf &
             "= " & ((a + b) / waru).ToString
     End Function
 
     Private Function fugou(x As Integer) As String
         Return If(x < 0, "-", "+")
+    End Function
+
+    ''' <summary>The size of x / waru, written as the drills write their numbers.</summary>
+    Private Function ookisa(x As Integer, waru As Integer) As String
+        Return (Math.Abs(x) / waru).ToString
     End Function
 End Module
