@@ -49,9 +49,10 @@ Public Class Form11
         ' 間違いの時「解き方」が有る場合
 
         Button1.Show()
-        ' Hiding the check button stops the problem from being marked after the solution has been
-        ' opened.
+        ' Hiding the check button and clearing han stop the problem from being marked after the
+        ' solution has been opened.
         Button2.Hide()
+        han = False
         tokikata()
 
         ' No problem has been shown yet.
@@ -126,8 +127,8 @@ Public Class Form11
         kaitohan = False
         kaisetu = False
 
-        ' han lets Enter mark only once per problem. The KeyDown handlers clear it before marking,
-        ' so a second Enter just moves focus to Button1.
+        ' han lets Enter mark only once per problem. It is cleared once the problem is marked or
+        ' its solution opened, so a later Enter just moves focus to Button1.
         han = True
         Button2.Show() '答え合わせのボタン
         ' Counted when the problem is shown, not when it is marked.
@@ -520,6 +521,7 @@ Public Class Form11
             If TextBox6.Text = "" Or TextBox7.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                han = True
                 Exit Sub
             End If
 
@@ -549,6 +551,7 @@ Public Class Form11
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                han = True
                 Exit Sub
             End If
 
@@ -615,6 +618,7 @@ Public Class Form11
         PictureBox1.BringToFront()
         ' Set before reportmondai so that Button1 does not advance monsu a second time.
         kaitohan = True
+        han = False
         reportmondai()
 
     End Sub
@@ -834,7 +838,7 @@ Public Class Form11
     End Sub
 
     Private Sub Button1_KeyDown(sender As Object, e As KeyEventArgs) Handles Button1.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Keys.Enter And han Then
             ' キーボードが押された時に行う処理
 
             kurikaito()

@@ -17,11 +17,12 @@ Public Class Form31
     Public kirokuhyouji, han, kaitohan, kaisetu As Boolean
 
     ''' <summary>
-    ''' Hides the answer button, so a problem whose hint was opened cannot be answered; Button1 is
-    ''' the only way on.
+    ''' Hides the answer button and clears han, so a problem whose hint was opened cannot be
+    ''' answered; Button1 is the only way on.
     ''' </summary>
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         kaisetu = True
+        han = False
         Button2.Hide()
         Button1.Show()
         Form33.Show()
@@ -305,11 +306,12 @@ Public Class Form31
         Dim pen As New Pen(Color.Black, 5)
         Dim font As New Font("ＭＳ ゴシック", 40)
 
-        ' Empty or non-numeric input changes no count and keeps Button2 showing, so the answer can
-        ' be typed again.
+        ' Empty or non-numeric input changes no count and keeps Button2 showing and han set, so the
+        ' answer can be typed and marked again.
         If TextBox5.Text = "" OrElse Not IsNumeric(TextBox5.Text) Then
             Button1.Hide()
             Button2.Show()
+            han = True
         Else
 
             ' The text is converted to a number for this comparison, so "+5" and "5" both match 5.
@@ -332,6 +334,7 @@ Public Class Form31
             Label10.Text = ((Int32.Parse(Label8.Text) * 100) / Int32.Parse(Label6.Text)).ToString()
             g.DrawString(TextBox5.Text, font, Brushes.Black, 310, 15)
             kaitohan = True
+            han = False
 
             PictureBox1.Image = canvas1
             PictureBox1.BringToFront()
@@ -342,8 +345,8 @@ Public Class Form31
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' han is set only when a problem is shown and cleared here, so a second Enter cannot
-            ' mark the same problem twice.
+            ' han is set when a problem is shown and cleared once it is marked or its hint is
+            ' opened, so Enter cannot mark the same problem twice.
             If Not han Then
                 Button1.Focus()
             Else
@@ -382,6 +385,6 @@ Public Class Form31
     End Sub
 
     Private Sub Button1_KeyDown(sender As Object, e As KeyEventArgs) Handles Button1.KeyDown
-        If e.KeyCode = Keys.Enter Then kurikaito()
+        If e.KeyCode = Keys.Enter And han Then kurikaito()
     End Sub
 End Class

@@ -34,6 +34,7 @@ Public Class Form41
     ''' </summary>
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         kaisetu = True
+        han = False
         Button2.Hide()
         Button1.Show()
         Form43.Show()
@@ -322,10 +323,11 @@ Public Class Form41
         Dim pen As New Pen(Color.Black, 5)
         Dim fone As New Font("Arial", 40)
 
-        ' An empty answer undoes the button swap above and counts nothing.
+        ' An empty answer undoes the button swap above, counts nothing and sets han again.
         If TextBox5.Text = "" Then
             Button1.Hide()
             Button2.Show()
+            han = True
         Else
             Dim kotai As String
             ' Double.ToString uses the current culture, and the typed text must match it exactly,
@@ -352,14 +354,15 @@ Public Class Form41
             PictureBox1.Image = btm
             PictureBox1.BringToFront()
             kaitohan = True
+            han = False
             reportmondai()
         End If
     End Sub
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' han is True only until the first Enter on the current problem, so later presses move
-            ' focus instead of checking again.
+            ' han is True only until the current problem is checked or its explanation opened, so
+            ' later presses move focus instead of checking again.
             If han = False Then
                 Button1.Focus()
             Else
@@ -389,7 +392,7 @@ Public Class Form41
     End Sub
 
     Private Sub Button1_KeyDown(sender As Object, e As KeyEventArgs) Handles Button1.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Keys.Enter And han Then
             kurikaito()
         End If
     End Sub

@@ -15,11 +15,12 @@ Public Class Form51
     Public kaitohan, kaisetu, kotafugokai As Boolean
 
     ''' <summary>
-    ''' Shows the solution for the current problem and hides 答え合わせ, so it can no longer be marked.
-    ''' kaisetu makes the next problem take a new record slot.
+    ''' Shows the solution for the current problem, hides 答え合わせ and clears han, so it can no
+    ''' longer be marked. kaisetu makes the next problem take a new record slot.
     ''' </summary>
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         kaisetu = True
+        han = False
         Button1.Show()
         Button2.Hide()
         tokikata()
@@ -456,10 +457,11 @@ Public Class Form51
         Dim Rab As Single = kota1 / kota2 * kotafu
 
         If uekai = 2 Then
-            ' An empty field is not marked or counted, and 答え合わせ comes back.
+            ' An empty field is not marked or counted, and 答え合わせ and han come back.
             If TextBox6.Text = "" Or TextBox7.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                han = True
                 Exit Sub
             ElseIf kotafu = kotafugoa And kota1 = TextBox7.Text And kota2 = TextBox6.Text And TextBox6.Text <> 1 Then
                 g.FillRectangle(Brushes.LightCyan, 310, 10, 365, 114)
@@ -484,6 +486,7 @@ Public Class Form51
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                han = True
                 Exit Sub
             ElseIf Rab.ToString = TextBox5.Text Then
                 g.FillRectangle(Brushes.LightCyan, 310, 10, 365, 114)
@@ -545,13 +548,14 @@ Public Class Form51
         ' kaitohan keeps the next 問題 click from advancing monsu a second time. reportmondai
         ' redraws this slot with the answer and then advances.
         kaitohan = True
+        han = False
         reportmondai()
     End Sub
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' han is True only between a new problem and its marking, so Enter marks each problem
-            ' once. After that, Enter moves focus to Button1.
+            ' han is True only between a new problem and its marking or solution, so Enter marks
+            ' each problem once. After that, Enter moves focus to Button1.
             If Not han = True Then
                 Button1.Focus()
             Else
@@ -715,7 +719,7 @@ Public Class Form51
     End Sub
 
     Private Sub Button1_KeyDown(sender As Object, e As KeyEventArgs) Handles Button1.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Keys.Enter And han Then
             kurikaito()
         End If
     End Sub
