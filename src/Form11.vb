@@ -859,6 +859,7 @@ Public Class Form11
         uekai = 1
         kotafugoa = 1
         Button4.Hide() '符号ボタン
+        Button2.Hide() '答え合わせのボタン
         Button1.Text = "問題表示"
         TextBox1.Hide()
         TextBox2.Hide()

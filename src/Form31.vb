@@ -35,6 +35,7 @@ Public Class Form31
         monsu = 1
         kotafugoa = 1
         Button1.Text = "問題表示"
+        Button2.Hide()
         TextBox1.Hide()
         kaisetu = False
         kaitohan = False

@@ -47,7 +47,8 @@ Public Class Form41
         monsu = 1
         kotafugoa = 1
         Button1.Text = "問題表示"
-        han = True
+        Button2.Hide()
+        han = False
         kaisetu = False
         kaitohan = False
     End Sub

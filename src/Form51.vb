@@ -735,6 +735,7 @@ Public Class Form51
         uekai = 1
         kotafugoa = 1
         Button4.Hide()
+        Button2.Hide()
         Button1.Text = "問題表示"
         TextBox1.Hide()
         TextBox2.Hide()
