@@ -555,9 +555,9 @@ Public Class Form11
                 Exit Sub
             End If
 
-            ' Compares text, not value. The entry must match Single.ToString of the answer
-            ' exactly, e.g. 1/2 needs "0.5", so ".5" or "0.50" are marked wrong.
-            If kotame.ToString = TextBox5.Text Then
+            ' Compares text, not value. The entry must match Single.ToString of the answer, with
+            ' "." in any culture, exactly, e.g. 1/2 needs "0.5", so ".5" or "0.50" are marked wrong.
+            If kotame.ToString(Globalization.CultureInfo.InvariantCulture) = TextBox5.Text Then
                 gr.FillRectangle(Brushes.LightCyan, 310, 10, 365, 114)
                 kaitogosei()
                 Button1.Focus()

@@ -331,9 +331,9 @@ Public Class Form41
             han = True
         Else
             Dim kotai As String
-            ' Double.ToString uses the current culture, and the typed text must match it exactly,
-            ' so 2.8 typed as 2.80 or +2.8 counts as wrong.
-            kotai = (kota1 / 100).ToString
+            ' Written with "." in any culture, and the typed text must match it exactly, so 2.8
+            ' typed as 2.80 or +2.8 counts as wrong.
+            kotai = (kota1 / 100).ToString(Globalization.CultureInfo.InvariantCulture)
 
             If kotai = TextBox5.Text Then
                 g.FillRectangle(Brushes.LightCyan, 310, 10, 365, 60)

@@ -488,7 +488,7 @@ Public Class Form51
                 Button2.Show()
                 han = True
                 Exit Sub
-            ElseIf Rab.ToString = TextBox5.Text Then
+            ElseIf Rab.ToString(Globalization.CultureInfo.InvariantCulture) = TextBox5.Text Then
                 g.FillRectangle(Brushes.LightCyan, 310, 10, 365, 114)
                 kaitogosei()
                 Button1.Focus()
