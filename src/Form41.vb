@@ -176,7 +176,7 @@ Public Class Form41
 
             ' When both numbers are whole, 0.1 is added to the first so at least one has decimals,
             ' e.g. 300 and 100 become "3.1" and "1".
-            If f1.Length = 1 And b1.Length = 1 Then
+            If fa1 Mod 100 = 0 And ba1 Mod 100 = 0 Then
                 fa1 = fa1 + 10
                 f1 = (fa1 / 100).ToString
             End If
