@@ -304,6 +304,13 @@ Public Class Form11
 
 
         PictureBox1.Image = cav
+        g.Dispose()
+        gr.Dispose()
+        fon.Dispose()
+        fo.Dispose()
+        pen.Dispose()
+        pal.Dispose()
+        bmp.Dispose()
         ' PictureBox1の こたえ当てゲーム
 
         fa1 = fa1 * fugofa
@@ -397,9 +404,12 @@ Public Class Form11
         If Form12.PictureBox1.Image IsNot Nothing Then
             Dim txb As New Bitmap(Form12.PictureBox1.Image)
             gr.DrawImage(txb, 0, 0, Form12.PictureBox1.Width, Form12.PictureBox1.Height)
+            txb.Dispose()
         End If
         gr.DrawImage(pic, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
         Form12.PictureBox1.Image = canvasall
+        gr.Dispose()
+        pic.Dispose()
     End Sub
     Private Sub TextBox6_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox6.KeyPress
         ' Only digits reach the fraction boxes. The sign comes from Button4 or from the numpad +
@@ -495,12 +505,15 @@ Public Class Form11
         If Form12.PictureBox1.Image IsNot Nothing Then
             Dim txb As New Bitmap(Form12.PictureBox1.Image)
             gr.DrawImage(txb, 0, 0, Form12.PictureBox1.Width, Form12.PictureBox1.Height)
+            txb.Dispose()
         End If
 
         gr.InterpolationMode = InterpolationMode.HighQualityBicubic
         gr.DrawImage(pic, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
 
         Form12.PictureBox1.Image = canvasall
+        gr.Dispose()
+        pic.Dispose()
         ' Only here does an answered problem move on to the next record cell.
         monsu = monsu + 1
 
@@ -614,6 +627,9 @@ Public Class Form11
         End If
 
         PictureBox1.Image = pic
+        gr.Dispose()
+        pen.Dispose()
+        font.Dispose()
 
         PictureBox1.BringToFront()
         ' Set before reportmondai so that Button1 does not advance monsu a second time.

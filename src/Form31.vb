@@ -147,6 +147,10 @@ Public Class Form31
             ' characters, so x = 87.
             g.DrawString(s, font0, Brushes.Black, 150 - s.Length * 9, 15)
             PictureBox1.Image = canvas
+            g.Dispose()
+            font0.Dispose()
+            canvas1.Dispose()
+            canvas0.Dispose()
             ' The signs are applied only after the text is built; "-12-5" gives -12 + -5 = -17.
             r3 = r3 * fugofa
             ba1 = ba1 * fugoba
@@ -193,12 +197,15 @@ Public Class Form31
             Dim canvas11 As Bitmap = New Bitmap(Form32.PictureBox1.Image)
             g2.DrawImage(canvas11, 0, 0, Form32.PictureBox1.Width,
                    Form32.PictureBox1.Height)
+            canvas11.Dispose()
         End If
 
         g2.InterpolationMode = InterpolationMode.HighQualityBicubic
         ' Each entry is scaled to 110 by 30 px, columns 150 px apart and rows 25 px apart.
         g2.DrawImage(canvas1, (monsux - 1) * 150, (monsuy - 1) * 25, 110, 30)
         Form32.PictureBox1.Image = canvasall
+        g2.Dispose()
+        canvas1.Dispose()
 
 
     End Sub
@@ -282,10 +289,13 @@ Public Class Form31
             Dim canvas11 As Bitmap = New Bitmap(Form32.PictureBox1.Image)
             g2.DrawImage(canvas11, 0, 0, Form32.PictureBox1.Width,
                    Form32.PictureBox1.Height)
+            canvas11.Dispose()
         End If
         g2.InterpolationMode = InterpolationMode.HighQualityBicubic
         g2.DrawImage(canvas1, (monsux - 1) * 150, (monsuy - 1) * 25, 110, 30)
         Form32.PictureBox1.Image = canvasall
+        g2.Dispose()
+        canvas1.Dispose()
 
         monsu = monsu + 1
 
@@ -341,6 +351,9 @@ Public Class Form31
             PictureBox1.BringToFront()
             reportmondai()
         End If
+        g.Dispose()
+        pen.Dispose()
+        font.Dispose()
 
     End Sub
 

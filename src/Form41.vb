@@ -188,6 +188,10 @@ Public Class Form41
             g.DrawString(s, Newpicturefont, Brushes.Black, 150 - (s.Length * 12), 15)
 
             PictureBox1.Image = btm2
+            g.Dispose()
+            Newpicturefont.Dispose()
+            btm.Dispose()
+            NewpictureBox.Dispose()
 
             faa1 = fa1 * fugofa
             fa1 = faa1
@@ -281,11 +285,14 @@ Public Class Form41
         If Form42.PictureBox1.Image IsNot Nothing Then
             Dim btm2 As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(btm2, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            btm2.Dispose()
         End If
 
         g.InterpolationMode = InterpolationMode.HighQualityBicubic
         g.DrawImage(btm, (monsux - 1) * 150, (monsuy - 1) * 25, 110, 30)
         Form42.PictureBox1.Image = canvasall
+        g.Dispose()
+        btm.Dispose()
     End Sub
     Sub reportmondai()
 
@@ -306,11 +313,14 @@ Public Class Form41
         If Form42.PictureBox1.Image IsNot Nothing Then
             Dim btm2 As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(btm2, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            btm2.Dispose()
         End If
 
         g.InterpolationMode = InterpolationMode.HighQualityBicubic
         g.DrawImage(btm, (monsux - 1) * 150, (monsuy - 1) * 25, 110, 30)
         Form42.PictureBox1.Image = canvasall
+        g.Dispose()
+        btm.Dispose()
         ' Advance only after drawing, so the next problem gets a new slot.
         monsu += 1
     End Sub
@@ -358,6 +368,9 @@ Public Class Form41
             han = False
             reportmondai()
         End If
+        g.Dispose()
+        pen.Dispose()
+        fone.Dispose()
     End Sub
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown

@@ -266,6 +266,13 @@ Public Class Form51
 
             End If
             PictureBox1.Image = canvas2
+            g.Dispose()
+            g2.Dispose()
+            f.Dispose()
+            fnt2.Dispose()
+            pen.Dispose()
+            img.Dispose()
+            canvas1.Dispose()
 
             ' Signs are applied only after drawing, so the drawn numbers stay unsigned.
             fuediageta = fuediageta * fugofa
@@ -413,7 +420,10 @@ Public Class Form51
             g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
+            img2.Dispose()
         End If
+        g2.Dispose()
+        img.Dispose()
 
 
     End Sub
@@ -440,7 +450,10 @@ Public Class Form51
             g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
+            img2.Dispose()
         End If
+        g2.Dispose()
+        img.Dispose()
         ' The slot advances only after marking. After slot 75, monsu goes back to 1 and old cells
         ' are drawn over.
         monsu += 1
@@ -544,6 +557,9 @@ Public Class Form51
         End If
 
         PictureBox1.Image = img
+        g.Dispose()
+        p.Dispose()
+        f.Dispose()
         PictureBox1.BringToFront()
         ' kaitohan keeps the next 問題 click from advancing monsu a second time. reportmondai
         ' redraws this slot with the answer and then advances.
