@@ -832,7 +832,7 @@ Public Class Form11
         End If
     End Sub
 
-    Private Sub Form1_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub Form11_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form12.Close()
         Form13.Close()
         Form4.Close()

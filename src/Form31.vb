@@ -29,7 +29,7 @@ Public Class Form31
         Form33.Focus()
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form31_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         kirokuhyouji = True
         Button3.Text = "記録非表示"
         monsu = 1
@@ -382,7 +382,7 @@ Public Class Form31
         End If
     End Sub
 
-    Private Sub Form1_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub Form31_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form32.Close()
         Form33.Close()
         Form36.Close()

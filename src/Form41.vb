@@ -41,7 +41,7 @@ Public Class Form41
         Form43.Focus()
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form41_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         kirokuhyouji = True
         Button3.Text = "記録非表示"
         monsu = 1
@@ -398,7 +398,7 @@ Public Class Form41
 
     End Sub
 
-    Private Sub Form1_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
+    Private Sub Form41_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
         Form42.Close()
         Form43.Close()
         Form25.Close()
