@@ -121,16 +121,16 @@ Public Class Form51
 
             Dim r As New Random()
             Dim fugouekaminoko% = r.Next(0, 2)
-            Dim fugouekashita% = r.Next(0, 2)
-            If fugouekashita = 1 Then
+            Dim fugor% = r.Next(0, 2)
+            If fugor = 1 Then
                 fugof = ""
                 fugofa = 1
             Else
                 fugof = "-"
                 fugofa = -1
             End If
-            Dim fugouboutenkigo% = r.Next(0, 2)
-            If fugouboutenkigo = 1 Then
+            Dim fugok% = r.Next(0, 2)
+            If fugok = 1 Then
                 fugob = "+"
                 fugoba = 1
             Else
@@ -139,24 +139,25 @@ Public Class Form51
             End If
 
             ' The fraction numerator is 1..10. With zengo False, its denominator is 2..10.
-            Dim fuediageta% = r.Next(1, 11)
-            Dim fuediagetb%
+            ' These locals hide the fields fa1 and fa2, as in Form11; the fields stay unset.
+            Dim fa1% = r.Next(1, 11)
+            Dim fa2%
             If zengo Then
-                Dim rbasic% = r.Next(1, 5)
-                Select Case rbasic
+                Dim rfabun% = r.Next(1, 5)
+                Select Case rfabun
                     Case 1
-                        fuediagetb = 2
+                        fa2 = 2
                     Case 2
-                        fuediagetb = 4
+                        fa2 = 4
                     Case 3
-                        fuediagetb = 5
+                        fa2 = 5
                     Case 4
-                        fuediagetb = 10
+                        fa2 = 10
                     Case Else
-                        fuediagetb = 10
+                        fa2 = 10
 
                 End Select
-            Else : fuediagetb = r.Next(2, 11)
+            Else : fa2 = r.Next(2, 11)
             End If
 
             ' Finds the largest common divisor up to 9 by trial. That covers terms up to 10 except
@@ -164,22 +165,22 @@ Public Class Form51
             ' 9/10.
             Dim fsg As Integer = 1
             For k = 1 To 9
-                If (fuediageta Mod k = 0) And (fuediagetb Mod k = 0) Then
+                If (fa1 Mod k = 0) And (fa2 Mod k = 0) Then
                     fsg = k
                 End If
             Next
-            fuediageta = fuediageta / fsg
-            fuediagetb = fuediagetb / fsg
+            fa1 = fa1 / fsg
+            fa2 = fa2 / fsg
             ' A whole-number term is not allowed. It becomes the original numerator minus one over
             ' the original denominator, e.g. 6/3 → 2/1 → 5/3. The denominator divided the
             ' numerator, so the new pair shares no factor.
-            If fuediageta Mod fuediagetb = 0 Then
-                fuediageta = fuediageta * fsg - 1
-                fuediagetb = fuediagetb * fsg
+            If fa1 Mod fa2 = 0 Then
+                fa1 = fa1 * fsg - 1
+                fa2 = fa2 * fsg
             End If
 
-            f1 = fuediageta.ToString
-            f2 = fuediagetb.ToString
+            f1 = fa1.ToString
+            f2 = fa2.ToString
 
 
             ba1 = r.Next(1, 11)
@@ -235,12 +236,12 @@ Public Class Form51
                 g2.DrawLine(pen, t, 69, 50 + t, 69)
 
                 ' A two-digit 10 is shifted 16 px left to stay over the bar.
-                If fuediageta = 10 Then
+                If fa1 = 10 Then
                     g2.DrawString(f1, f, Brushes.Black, t - 16, 15)
                 Else
                     g2.DrawString(f1, f, Brushes.Black, t, 15)
                 End If
-                If fuediagetb = 10 Then
+                If fa2 = 10 Then
                     g2.DrawString(f2, f, Brushes.Black, t - 16, 65)
                 Else
                     g2.DrawString(f2, f, Brushes.Black, t, 65)
@@ -249,7 +250,7 @@ Public Class Form51
             If zengo Then
                 t% = 25
                 x% = 7
-                mdl = fugof & (fuediageta / fuediagetb).ToString & fugob
+                mdl = fugof & (fa1 / fa2).ToString & fugob
                 g2.DrawString(mdl, f, Brushes.Black, 205 - mdl.Length * 30, 45)
                 g2.DrawLine(pen, 205 - x, 69, 255 - x, 69)
 
@@ -275,11 +276,11 @@ Public Class Form51
             canvas1.Dispose()
 
             ' Signs are applied only after drawing, so the drawn numbers stay unsigned.
-            fuediageta = fuediageta * fugofa
+            fa1 = fa1 * fugofa
             ba1 = ba1 * fugoba
             ' a/b + c/d = (ad + bc)/bd, e.g. -1/3 + 0.5 gives (-1·2 + 3·1)/6 = 1/6.
-            kota2 = fuediagetb * ba2
-            kota1 = fuediageta * ba2 + fuediagetb * ba1
+            kota2 = fa2 * ba2
+            kota1 = fa1 * ba2 + fa2 * ba1
 
             Dim jsg As Integer = 1
             ' kota2 is at most 10 × 10 = 100, so trying k up to 100 finds the full common divisor.
@@ -467,7 +468,7 @@ Public Class Form51
         Dim p As New Pen(Color.Black, 5)
         Dim f As New Drawing.Font("Arial", 40)
         ' The exact answer's value, used for number mode. Single keeps about 7 significant digits.
-        Dim Rab As Single = kota1 / kota2 * kotafu
+        Dim kotame As Single = kota1 / kota2 * kotafu
 
         If uekai = 2 Then
             ' An empty field is not marked or counted, and 答え合わせ and han come back.
@@ -501,7 +502,7 @@ Public Class Form51
                 Button2.Show()
                 han = True
                 Exit Sub
-            ElseIf Rab.ToString(Globalization.CultureInfo.InvariantCulture) = TextBox5.Text Then
+            ElseIf kotame.ToString(Globalization.CultureInfo.InvariantCulture) = TextBox5.Text Then
                 g.FillRectangle(Brushes.LightCyan, 310, 10, 365, 114)
                 kaitogosei()
                 Button1.Focus()
@@ -527,12 +528,12 @@ Public Class Form51
         ' fukai 1 draws the fraction with no sign. Each line is offset by (47 + 25 × longest
         ' length) / (its length + 1), e.g. 3 over 4 gives 298 + 72/2 = 334.
         If uekai = 2 And fukai = 1 Then
-            Dim tfl1 As Integer = TextBox7.TextLength
-            Dim tfl2 As Integer = TextBox6.TextLength
-            Dim hirosa As Integer = Math.Max(tfl1, tfl2)
+            Dim tfl7 As Integer = TextBox7.TextLength
+            Dim tfl6 As Integer = TextBox6.TextLength
+            Dim hirosa As Integer = Math.Max(tfl7, tfl6)
             g.DrawLine(p, 330, 69, 25 * hirosa + 332 + 25, 69)
-            g.DrawString(TextBox7.Text, f, Brushes.Black, 298 + (47 + 25 * hirosa) / (tfl1 + 1), 10)
-            g.DrawString(TextBox6.Text, f, Brushes.Black, 298 + (47 + 25 * hirosa) / (tfl2 + 1), 69)
+            g.DrawString(TextBox7.Text, f, Brushes.Black, 298 + (47 + 25 * hirosa) / (tfl7 + 1), 10)
+            g.DrawString(TextBox6.Text, f, Brushes.Black, 298 + (47 + 25 * hirosa) / (tfl6 + 1), 69)
         End If
 
         ' With a sign drawn first, the bar and digits move 25 px right.
