@@ -104,14 +104,14 @@ Public Class Form41
             PictureBox1.BringToFront()
 
             '新規描画フレームの参照を取得
-            Dim NewpictureBox As New Bitmap(450, 100)
+            Dim Newpicture As New Bitmap(450, 100)
             Dim Newpicturegraphics As Graphics
-            Newpicturegraphics = Graphics.FromImage(NewpictureBox)
+            Newpicturegraphics = Graphics.FromImage(Newpicture)
             Newpicturegraphics.FillRectangle(Brushes.White, 0, 7, 450, 28)
             Dim Newpicturefont As New Font("Arial", 40)
             Newpicturegraphics.Dispose()
 
-            PictureBox1.Image = NewpictureBox
+            PictureBox1.Image = Newpicture
 
             '描画先ピクチャーからイメージを取得して描画
             Dim btm As New Bitmap(PictureBox1.Image)
@@ -191,7 +191,7 @@ Public Class Form41
             g.Dispose()
             Newpicturefont.Dispose()
             btm.Dispose()
-            NewpictureBox.Dispose()
+            Newpicture.Dispose()
 
             faa1 = fa1 * fugofa
             fa1 = faa1
