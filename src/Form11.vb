@@ -182,8 +182,6 @@ Public Class Form11
         gr.DrawLine(pen, 205 - f2c, 69, 255 - f2c, 69)
 
         Dim randmg As New Random()
-        Dim num As Integer
-        num = randmg.Next(0, 2) '0か1
         Dim fugor As Integer
         fugor = randmg.Next(0, 2) '0か1
 

@@ -314,7 +314,6 @@ Public Class Form31
 
         Dim g As Graphics = Graphics.FromImage(canvas1)
 
-        Dim pen As New Pen(Color.Black, 5)
         Dim font As New Font("ＭＳ ゴシック", 40)
 
         ' Empty or non-numeric input changes no count and keeps Button2 showing and han set, so the
@@ -352,7 +351,6 @@ Public Class Form31
             reportmondai()
         End If
         g.Dispose()
-        pen.Dispose()
         font.Dispose()
 
     End Sub

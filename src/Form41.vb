@@ -331,7 +331,6 @@ Public Class Form41
         Dim btm As New Bitmap(PictureBox1.Image)
         Dim g As Graphics
         g = Graphics.FromImage(btm)
-        Dim pen As New Pen(Color.Black, 5)
         Dim fone As New Font("Arial", 40)
 
         ' An empty answer undoes the button swap above, counts nothing and sets han again.
@@ -369,7 +368,6 @@ Public Class Form41
             reportmondai()
         End If
         g.Dispose()
-        pen.Dispose()
         fone.Dispose()
     End Sub
 

@@ -104,7 +104,6 @@ Public Class Form51
             g.FillRectangle(Drawing.Brushes.White, 0, 6, 400, 112)
 
             Dim f As New Drawing.Font("ＭＳ　Ｐゴシック", 40)
-            Dim fnt2 As New Drawing.Font("ＭＳ　Ｐゴシック", 35)
 
             PictureBox1.Image = canvas1
             Dim img As New Drawing.Bitmap(PictureBox1.Image)
@@ -120,7 +119,6 @@ Public Class Form51
             zengo = False
 
             Dim r As New Random()
-            Dim fugouekaminoko% = r.Next(0, 2)
             Dim fugor% = r.Next(0, 2)
             If fugor = 1 Then
                 fugof = ""
@@ -270,7 +268,6 @@ Public Class Form51
             g.Dispose()
             g2.Dispose()
             f.Dispose()
-            fnt2.Dispose()
             pen.Dispose()
             img.Dispose()
             canvas1.Dispose()
