@@ -39,9 +39,6 @@ Public Class Form31
         TextBox1.Hide()
         kaisetu = False
         kaitohan = False
-
-        kaisetu = False
-        kaitohan = False
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
