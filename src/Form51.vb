@@ -7,7 +7,7 @@ Public Class Form51
     ''' The record sheet for all problems. It is sized from Form52's picture box when this form is
     ''' created, and monde and reportmondai draw into it.
     ''' </summary>
-    Public canvasall As New System.Drawing.Bitmap(Form52.PictureBox1.Width, Form52.PictureBox1.Height)
+    Public canvasall As New Bitmap(Form52.PictureBox1.Width, Form52.PictureBox1.Height)
     Public kirokuhyouji As Boolean
     Public han As Boolean
     Public sspeed As Integer
@@ -99,17 +99,17 @@ Public Class Form51
 
             ' The white canvas1 is stretched into the top-left 300 × 200 of canvas2 as the
             ' background under the expression.
-            Dim canvas1 As New Drawing.Bitmap(400, 100)
-            Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas1)
-            g.FillRectangle(Drawing.Brushes.White, 0, 6, 400, 112)
+            Dim canvas1 As New Bitmap(400, 100)
+            Dim g As Graphics = Graphics.FromImage(canvas1)
+            g.FillRectangle(Brushes.White, 0, 6, 400, 112)
 
-            Dim f As New Drawing.Font("ＭＳ　Ｐゴシック", 40)
+            Dim f As New Font("ＭＳ　Ｐゴシック", 40)
 
             PictureBox1.Image = canvas1
-            Dim img As New Drawing.Bitmap(PictureBox1.Image)
-            Dim canvas2 As New Drawing.Bitmap(PictureBox1.Width, PictureBox1.Height)
-            Dim g2 As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas2)
-            g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            Dim img As New Bitmap(PictureBox1.Image)
+            Dim canvas2 As New Bitmap(PictureBox1.Width, PictureBox1.Height)
+            Dim g2 As Graphics = Graphics.FromImage(canvas2)
+            g2.InterpolationMode = InterpolationMode.HighQualityBicubic
 
 
             g2.DrawImage(img, 0, 0, 300, 200)
@@ -341,12 +341,12 @@ Public Class Form51
         End If
     End Sub
     Public Sub kaitomae()
-        Dim canvas As New Drawing.Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas)
-        Dim font As Drawing.Font = New Drawing.Font("Arial", 20)
-        g.FillRectangle(Drawing.Brushes.PaleTurquoise, 0, 0, 170, 124)
-        g.DrawString("答えを入れ", font, Drawing.Brushes.SlateGray, 13, 25)
-        g.DrawString("解答クリック", font, Drawing.Brushes.DimGray, 10, 65)
+        Dim canvas As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(canvas)
+        Dim font As Font = New Font("Arial", 20)
+        g.FillRectangle(Brushes.PaleTurquoise, 0, 0, 170, 124)
+        g.DrawString("答えを入れ", font, Brushes.SlateGray, 13, 25)
+        g.DrawString("解答クリック", font, Brushes.DimGray, 10, 65)
 
         g.Dispose()
         font.Dispose()
@@ -354,11 +354,11 @@ Public Class Form51
     End Sub
 
     Public Sub kaitogosei()
-        Dim canvas As New Drawing.Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas)
-        Dim font As Drawing.Font = New Drawing.Font("Arial", 40, FontStyle.Bold)
+        Dim canvas As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(canvas)
+        Dim font As Font = New Font("Arial", 40, FontStyle.Bold)
         g.FillEllipse(Brushes.LightCyan, 0, 0, 170, 124)
-        g.DrawString("正解", font, Drawing.Brushes.Violet, 16, 36)
+        g.DrawString("正解", font, Brushes.Violet, 16, 36)
 
         g.Dispose()
         font.Dispose()
@@ -366,24 +366,24 @@ Public Class Form51
     End Sub
 
     Public Sub kaitogomati()
-        Dim canvas As New Drawing.Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas)
-        Dim font As Drawing.Font = New Drawing.Font("Arial", 30)
+        Dim canvas As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(canvas)
+        Dim font As Font = New Font("Arial", 30)
         g.FillEllipse(Brushes.Yellow, 0, 0, 170, 124)
         g.FillRectangle(Brushes.Yellow, 10, 10, 150, 104)
-        g.DrawString("間違い", font, Drawing.Brushes.Gray, 16, 39)
+        g.DrawString("間違い", font, Brushes.Gray, 16, 39)
 
         g.Dispose()
         font.Dispose()
         PictureBox3.Image = canvas
     End Sub
     Public Sub tokikata()
-        Dim canvas As New Drawing.Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas)
-        Dim font As Drawing.Font = New Drawing.Font("Arial", 20)
+        Dim canvas As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(canvas)
+        Dim font As Font = New Font("Arial", 20)
         g.FillRectangle(Brushes.Moccasin, 0, 0, 170, 124)
-        g.DrawString("次の問題を", font, Drawing.Brushes.SlateGray, 13, 25)
-        g.DrawString("　クリック", font, Drawing.Brushes.DimGray, 20, 65)
+        g.DrawString("次の問題を", font, Brushes.SlateGray, 13, 25)
+        g.DrawString("　クリック", font, Brushes.DimGray, 20, 65)
 
 
         g.Dispose()
@@ -404,18 +404,18 @@ Public Class Form51
         monsux = Math.Ceiling(monsu / 15)
 
 
-        Dim img As New Drawing.Bitmap(PictureBox1.Image)
-        Dim g2 As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvasall)
+        Dim img As New Bitmap(PictureBox1.Image)
+        Dim g2 As Graphics = Graphics.FromImage(canvasall)
         ' When the record window already shows an image, it is copied back over the sheet before
         ' the new cell is drawn.
         If Form52.PictureBox1.Image Is Nothing Then
-            g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            g2.InterpolationMode = InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
         Else
-            Dim img2 As New Drawing.Bitmap(Form52.PictureBox1.Image)
+            Dim img2 As New Bitmap(Form52.PictureBox1.Image)
             g2.DrawImage(img2, 0, 0, Form52.PictureBox1.Width, Form52.PictureBox1.Height)
-            g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            g2.InterpolationMode = InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
             img2.Dispose()
@@ -436,16 +436,16 @@ Public Class Form51
         End If
         monsux = Math.Ceiling(monsu / 15)
 
-        Dim img As New Drawing.Bitmap(PictureBox1.Image)
-        Dim g2 As Drawing.Graphics = System.Drawing.Graphics.FromImage(canvasall)
+        Dim img As New Bitmap(PictureBox1.Image)
+        Dim g2 As Graphics = Graphics.FromImage(canvasall)
         If Form52.PictureBox1.Image Is Nothing Then
-            g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            g2.InterpolationMode = InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
         Else
-            Dim img2 As New Drawing.Bitmap(Form52.PictureBox1.Image)
+            Dim img2 As New Bitmap(Form52.PictureBox1.Image)
             g2.DrawImage(img2, 0, 0, Form52.PictureBox1.Width, Form52.PictureBox1.Height)
-            g2.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            g2.InterpolationMode = InterpolationMode.HighQualityBicubic
             g2.DrawImage(img, (monsux - 1) * 150, (monsuy - 1) * 30, 110, 30)
             Form52.PictureBox1.Image = canvasall
             img2.Dispose()
@@ -460,10 +460,10 @@ Public Class Form51
     Public Sub kurikaito()
         Button2.Hide()
         Button1.Show()
-        Dim img As New Drawing.Bitmap(PictureBox1.Image)
-        Dim g As Drawing.Graphics = System.Drawing.Graphics.FromImage(img)
+        Dim img As New Bitmap(PictureBox1.Image)
+        Dim g As Graphics = Graphics.FromImage(img)
         Dim p As New Pen(Color.Black, 5)
-        Dim f As New Drawing.Font("Arial", 40)
+        Dim f As New Font("Arial", 40)
         ' The exact answer's value, used for number mode. Single keeps about 7 significant digits.
         Dim kotame As Single = kota1 / kota2 * kotafu
 
@@ -723,11 +723,11 @@ Public Class Form51
 
     Private Sub PictureBox3_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles PictureBox3.MouseDoubleClick
         Dim msg = "カーソルがTextBox内にあるとき" _
-                   & Microsoft.VisualBasic.vbLf & Microsoft.VisualBasic.vbLf _
+                   & vbLf & vbLf _
                    & "　分数と整数の切替えは，「/」でも切替えができます。" _
-                      & Microsoft.VisualBasic.vbLf & Microsoft.VisualBasic.vbLf _
+                      & vbLf & vbLf _
                       & "　分数の分子と分母の入力の切替えは，「＊」でも切替えができます。" _
-                      & Microsoft.VisualBasic.vbLf & Microsoft.VisualBasic.vbLf _
+                      & vbLf & vbLf _
                       & "　分数の符号の切替えは，「+-」でもできます。"
         MessageBox.Show(msg, "入力説明", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
