@@ -67,7 +67,7 @@ Public Class Form51
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Above 76 no problem is made and Form49 is shown instead. reportmondai wraps monsu from
         ' 76 back to 1.
-        If Not monsu <= 76 Then
+        If monsu > 76 Then
             Form49.Show()
             Form49.BringToFront()
         Else
@@ -299,7 +299,7 @@ Public Class Form51
             ' These boxes are hidden at load and only hold the signed numerator and the
             ' denominator.
             TextBox1.Text = (kota1 * kotafu)
-            TextBox2.Text = (kota2)
+            TextBox2.Text = kota2
 
             uekai = 2
             fukai = 1
@@ -516,7 +516,7 @@ Public Class Form51
         End If
         ' This is the rate over problems shown, not only those marked. 2 of 3 gives
         ' "66.6666666666667", because / yields a Double.
-        Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse((Label6.Text))).ToString
+        Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse(Label6.Text)).ToString
 
         If uekai = 3 Then
             g.DrawString(TextBox5.Text, f, Brushes.Black, 310, 40)
@@ -570,7 +570,7 @@ Public Class Form51
         If e.KeyCode = Keys.Enter Then
             ' han is True only between a new problem and its marking or solution, so Enter marks
             ' each problem once. After that, Enter moves focus to Button1.
-            If Not han = True Then
+            If Not han Then
                 Button1.Focus()
             Else
                 han = False
@@ -586,7 +586,7 @@ Public Class Form51
 
     Private Sub TextBox6_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox6.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If Not han = True Then
+            If Not han Then
                 Button1.Focus()
             Else
                 han = False
@@ -628,7 +628,7 @@ Public Class Form51
 
     Private Sub TextBox7_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox7.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If Not han = True Then
+            If Not han Then
                 Button1.Focus()
             Else
                 han = False
